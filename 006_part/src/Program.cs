@@ -1,0 +1,21 @@
+using java.lang;
+
+public class HelloWorld : Object
+{
+    /// <summary>
+    /// Converts plain .NET strings to java.lang.String before calling main.
+    /// </summary>
+    public static void EntryFromArgs(string[] b)
+    {
+        main(String.fromConstantPoolString(b));
+    }
+
+    public HelloWorld()
+    {
+    }
+    public static void main(String[] args)
+    {
+        // main ignores its arguments; output never varies.
+        System.Console.WriteLine("Hello Java# !");
+    }
+}
