@@ -2,6 +2,11 @@ using java.lang;
 
 public class HelloWorld : Object
 {
+    public static void Main(string[] args)
+    {
+        EntryFromArgs(args);
+    }
+
     /// <summary>
     /// Converts plain .NET strings to java.lang.String before calling main.
     /// </summary>

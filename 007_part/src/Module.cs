@@ -3,6 +3,11 @@ using Fujitsu.COBOL;
 
 internal class Module
 {
+    public static void Main()
+    {
+        MAIN();
+    }
+
     public static void MAIN()
     {
         Console.Write("Hello COBOL world!");
