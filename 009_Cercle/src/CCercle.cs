@@ -4,6 +4,8 @@ namespace Cercle
 {
     public class CCercle : CPoint
     {
+        private long m_r;
+
         public CCercle()
         {
             // An empty circle starts with radius zero.
