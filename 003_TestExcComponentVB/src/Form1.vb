@@ -17,11 +17,19 @@ Partial Public Class Form1
     End Sub
 
     <STAThread()> Shared Sub Main()
-        Thread.CurrentThread.ApartmentState = ApartmentState.STA
         Application.Run(New Form1())
     End Sub
 
-    Private Sub Button2_Click(ByVal sender As Object, ByVal e As System.EventArgs)
+    Private Sub Button1_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button1.Click
+        On Error GoTo ErrorHandler
+        Dim Exc As New CExcComponent
+        Exc.TestException()
+        Exit Sub
+ErrorHandler:
+        MsgBox(Err.Description & ControlChars.NewLine & Err.Source)
+    End Sub
+
+    Private Sub Button2_Click(ByVal sender As Object, ByVal e As System.EventArgs) Handles Button2.Click
         Try
             Dim Exc As New CExcComponent
             Exc.TestException()
