@@ -43,9 +43,6 @@ namespace VBThread
         [STAThread]
         public static void Main()
         {
-            // This repeats the request made by the STAThread attribute. Windows Forms expects its
-            // UI thread to be single-threaded apartment.
-            Thread.CurrentThread.ApartmentState = ApartmentState.STA;
             Application.Run(new Form1());
         }
 
@@ -68,12 +65,15 @@ namespace VBThread
             [MethodImpl(MethodImplOptions.Synchronized)]
             set
             {
+                EventHandler value2 = new EventHandler(this.Button1_Click);
                 if (this._Button1 != null)
                 {
+                    this._Button1.Click -= value2;
                 }
                 this._Button1 = value;
                 if (this._Button1 != null)
                 {
+                    this._Button1.Click += value2;
                 }
             }
         }
@@ -106,12 +106,15 @@ namespace VBThread
             [MethodImpl(MethodImplOptions.Synchronized)]
             set
             {
+                EventHandler value2 = new EventHandler(this.Button2_Click);
                 if (this._Button2 != null)
                 {
+                    this._Button2.Click -= value2;
                 }
                 this._Button2 = value;
                 if (this._Button2 != null)
                 {
+                    this._Button2.Click += value2;
                 }
             }
         }
@@ -125,12 +128,15 @@ namespace VBThread
             [MethodImpl(MethodImplOptions.Synchronized)]
             set
             {
+                EventHandler value2 = new EventHandler(this.Button3_Click);
                 if (this._Button3 != null)
                 {
+                    this._Button3.Click -= value2;
                 }
                 this._Button3 = value;
                 if (this._Button3 != null)
                 {
+                    this._Button3.Click += value2;
                 }
             }
         }
@@ -188,12 +194,15 @@ namespace VBThread
             [MethodImpl(MethodImplOptions.Synchronized)]
             set
             {
+                EventHandler value2 = new EventHandler(this.Button5_Click);
                 if (this._Button5 != null)
                 {
+                    this._Button5.Click -= value2;
                 }
                 this._Button5 = value;
                 if (this._Button5 != null)
                 {
+                    this._Button5.Click += value2;
                 }
             }
         }
@@ -207,18 +216,23 @@ namespace VBThread
             [MethodImpl(MethodImplOptions.Synchronized)]
             set
             {
+                EventHandler value2 = new EventHandler(this.Button6_Click);
                 if (this._Button6 != null)
                 {
+                    this._Button6.Click -= value2;
                 }
                 this._Button6 = value;
                 if (this._Button6 != null)
                 {
+                    this._Button6.Click += value2;
                 }
             }
         }
 
         public Form1()
         {
+            this.Load += new EventHandler(this.Form1_Load);
+            this.Closing += new CancelEventHandler(this.Form1_Closing);
             this.InitializeComponent();
         }
 
@@ -330,6 +344,13 @@ namespace VBThread
             {
                 this.t.Abort();
             }
+        }
+
+        private void Button1_Click(object sender, EventArgs e)
+        {
+            this.t = new Thread(new ThreadStart(this.ThreadMethod));
+            this.t.Start();
+            this.Button1.Enabled = false;
         }
 
         private void Button2_Click(object sender, EventArgs e)

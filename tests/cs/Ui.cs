@@ -16,6 +16,14 @@ public static class Ui
     /// </summary>
     public static List<string> Click(Form form, string button)
     {
+        return Answer(form, ((Button)form.Controls[button]).PerformClick);
+    }
+
+    /// <summary>
+    /// Does the action and returns the titles of the message boxes that it opened, closing each.
+    /// </summary>
+    public static List<string> Answer(Form form, Action action)
+    {
         List<string> titles = new List<string>();
         System.Windows.Forms.Timer closer = new System.Windows.Forms.Timer { Interval = 100 };
         closer.Tick += (sender, e) =>
@@ -29,7 +37,7 @@ public static class Ui
         closer.Start();
         try
         {
-            ((Button)form.Controls[button]).PerformClick();
+            action();
         }
         finally
         {

@@ -1,0 +1,135 @@
+using System;
+using System.IO;
+using System.Reflection;
+using System.Threading;
+using System.Windows.Forms;
+using Xunit;
+
+public class VBThreadTests
+{
+    private static int Count(Form form)
+    {
+        string text = form.Controls["Label1"].Text;
+        return text.StartsWith("Thread itération ") ? int.Parse(text.Substring(17)) : -1;
+    }
+
+    private static Thread Worker(Form form)
+    {
+        return (Thread)typeof(VBThread.Form1).GetField("t", BindingFlags.NonPublic | BindingFlags.Instance).GetValue(form);
+    }
+
+    private static Form Started()
+    {
+        Form form = new VBThread.Form1();
+        form.Show();
+        Ui.Click(form, "Button1");
+        Ui.WaitFor(() => Count(form) > 0);
+        return form;
+    }
+
+    private static void WaitForSuspended(Thread worker)
+    {
+        Ui.WaitFor(() => (worker.ThreadState & ThreadState.Suspended) != 0);
+    }
+
+    [Fact]
+    public void StartCountsOnAWorkerAndDisablesStart()
+    {
+        using (Form form = Started())
+        {
+            Assert.False(form.Controls["Button1"].Enabled);
+            int count = Count(form);
+            Ui.WaitFor(() => Count(form) > count + 2);
+            Ui.Click(form, "Button5");
+        }
+    }
+
+    [Fact]
+    public void ThreadStateTellsWhetherThereIsAWorker()
+    {
+        using (Form form = new VBThread.Form1())
+        {
+            form.Show();
+            Assert.Equal(new[] { "VBThread" }, Ui.Click(form, "Button2"));
+            Assert.Equal("Label2", form.Controls["Label2"].Text);
+            Ui.Click(form, "Button1");
+            Assert.Equal(new[] { "Info" }, Ui.Click(form, "Button2"));
+            Assert.StartsWith("ThreadState : ", form.Controls["Label2"].Text);
+            Ui.Click(form, "Button5");
+        }
+    }
+
+    [Fact]
+    public void InterruptEndsTheWorkerAtItsNextSleep()
+    {
+        using (Form form = Started())
+        {
+            Thread worker = Worker(form);
+            Assert.Empty(Ui.Click(form, "Button3"));
+            Assert.StartsWith("ThreadState : ", form.Controls["Label2"].Text);
+            Assert.True(form.Controls["Button1"].Enabled);
+            Assert.True(worker.Join(5000));
+            Assert.Null(Worker(form));
+        }
+        // The unhandled ThreadInterruptedException ends the worker alone only under this policy.
+        string config = File.ReadAllText(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "VBThread.exe.config"));
+        Assert.Contains("<legacyUnhandledExceptionPolicy enabled=\"1\"", config);
+    }
+
+    [Fact]
+    public void SuspendFreezesTheCount()
+    {
+        using (Form form = Started())
+        {
+            Thread worker = Worker(form);
+            Ui.Click(form, "Button4");
+            Assert.Contains("Suspend", form.Controls["Label2"].Text);
+            WaitForSuspended(worker);
+            int count = Count(form);
+            Thread.Sleep(300);
+            Assert.Equal(count, Count(form));
+            Ui.Click(form, "Button6");
+            Ui.Click(form, "Button5");
+        }
+    }
+
+    [Fact]
+    public void StopAbortsTheWorker()
+    {
+        using (Form form = Started())
+        {
+            Thread worker = Worker(form);
+            Ui.Click(form, "Button5");
+            Assert.StartsWith("ThreadState : ", form.Controls["Label2"].Text);
+            Assert.True(form.Controls["Button1"].Enabled);
+            Assert.True(worker.Join(5000));
+            Assert.Null(Worker(form));
+        }
+    }
+
+    [Fact]
+    public void ResumeGoesOnAndSwallowsTheErrorOfARunningWorker()
+    {
+        using (Form form = Started())
+        {
+            Ui.Click(form, "Button4");
+            WaitForSuspended(Worker(form));
+            int count = Count(form);
+            Assert.Empty(Ui.Click(form, "Button6"));
+            Ui.WaitFor(() => Count(form) > count);
+            string state = form.Controls["Label2"].Text;
+            Assert.Empty(Ui.Click(form, "Button6"));
+            Assert.Equal(state, form.Controls["Label2"].Text);
+            Ui.Click(form, "Button5");
+        }
+    }
+
+    [Fact]
+    public void ClosingSaysSoAndAbortsTheWorker()
+    {
+        Form form = Started();
+        Thread worker = Worker(form);
+        Assert.Equal(new[] { "Info" }, Ui.Answer(form, form.Close));
+        Assert.True(worker.Join(5000));
+    }
+}
