@@ -23,19 +23,13 @@ Public Class TestExcComponentVBTests
         Return titles
     End Function
 
-    <Fact>
-    Public Sub Button2ShowsTheComponentsException()
+    <Theory>
+    <InlineData("Button1")>
+    <InlineData("Button2")>
+    Public Sub ButtonShowsTheComponentsException(button As String)
         Using form As New TestExcComponentVB.Form1()
             form.Show()
-            Assert.Single(Click(form, "Button2"))
-        End Using
-    End Sub
-
-    <Fact>
-    Public Sub Button1ShowsTheComponentsErrorTheOldWay()
-        Using form As New TestExcComponentVB.Form1()
-            form.Show()
-            Assert.Single(Click(form, "Button1"))
+            Assert.Single(Click(form, button))
         End Using
     End Sub
 
