@@ -59,18 +59,26 @@ public class VBThreadTests
         }
     }
 
-    [Fact]
-    public void InterruptEndsTheWorkerAtItsNextSleep()
+    /// <summary>
+    /// Clicks the button on a started worker: it ends, Start is enabled and the form forgets it.
+    /// </summary>
+    private static void AssertEndsTheWorker(string button)
     {
         using (Form form = Started())
         {
             Thread worker = Worker(form);
-            Assert.Empty(Ui.Click(form, "Button3"));
+            Assert.Empty(Ui.Click(form, button));
             Assert.StartsWith("ThreadState : ", form.Controls["Label2"].Text);
             Assert.True(form.Controls["Button1"].Enabled);
             Assert.True(worker.Join(5000));
             Assert.Null(Worker(form));
         }
+    }
+
+    [Fact]
+    public void InterruptEndsTheWorkerAtItsNextSleep()
+    {
+        AssertEndsTheWorker("Button3");
         // The unhandled ThreadInterruptedException ends the worker alone only under this policy.
         string config = File.ReadAllText(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "VBThread.exe.config"));
         Assert.Contains("<legacyUnhandledExceptionPolicy enabled=\"1\"", config);
@@ -96,15 +104,7 @@ public class VBThreadTests
     [Fact]
     public void StopAbortsTheWorker()
     {
-        using (Form form = Started())
-        {
-            Thread worker = Worker(form);
-            Ui.Click(form, "Button5");
-            Assert.StartsWith("ThreadState : ", form.Controls["Label2"].Text);
-            Assert.True(form.Controls["Button1"].Enabled);
-            Assert.True(worker.Join(5000));
-            Assert.Null(Worker(form));
-        }
+        AssertEndsTheWorker("Button5");
     }
 
     [Fact]
