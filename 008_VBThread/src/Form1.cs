@@ -310,25 +310,40 @@ namespace VBThread
             // The loop runs for num = 0 through 500 inclusive, which is 501 iterations. At 50 ms
             // of sleep each, a full run takes at least about 25 seconds.
             long num = 0L;
-            do
+            try
             {
-				this.Label1.Text = "Thread itération " + num.ToString();
-				// Refresh repaints the label immediately rather than waiting for a later paint
-				// message, so each count is shown as it is set.
-				this.Label1.Refresh();
-                // The sleep is the point where Interrupt takes effect, and it sets the pace of the
-                // count.
-                Thread.Sleep(50);
-                // The checked addition would throw OverflowException on overflow, which the bound
-                // of 500 keeps from happening.
-                long num2 = checked(num + 1L);
-                num = num2;
+                do
+                {
+                    // The labels belong to the window's thread, so the worker has it set them.
+                    this.Invoke(new MethodInvoker(delegate
+                    {
+                        this.Label1.Text = "Thread itération " + num.ToString();
+                        // Refresh repaints the label immediately rather than waiting for a later paint
+                        // message, so each count is shown as it is set.
+                        this.Label1.Refresh();
+                    }));
+                    // The sleep and the wait in Invoke are where Interrupt takes effect, and the
+                    // sleep sets the pace of the count.
+                    Thread.Sleep(50);
+                    // The checked addition would throw OverflowException on overflow, which the bound
+                    // of 500 keeps from happening.
+                    long num2 = checked(num + 1L);
+                    num = num2;
+                }
+                while (num <= 500L);
             }
-            while (num <= 500L);
-			this.Label1.Text = "Exiting Thread";
-			// Start is enabled again only after a full run; the Interrupt and Stop handlers enable
-			// it themselves.
-			this.Button1.Enabled = true;
+            catch (ThreadInterruptedException)
+            {
+                // Interrupt ends the worker here; its handler has enabled Start.
+                return;
+            }
+            this.Invoke(new MethodInvoker(delegate
+            {
+                this.Label1.Text = "Exiting Thread";
+                // Start is enabled again only after a full run; the Interrupt and Stop handlers enable
+                // it themselves.
+                this.Button1.Enabled = true;
+            }));
         }
 
         private void Form1_Load(object sender, EventArgs e)
@@ -342,6 +357,11 @@ namespace VBThread
             // so no abort is requested in those cases.
             if (!Information.IsNothing(this.t))
             {
+                // Abort refuses a suspended worker, so it is resumed first.
+                if ((this.t.ThreadState & System.Threading.ThreadState.Suspended) != 0)
+                {
+                    this.t.Resume();
+                }
                 this.t.Abort();
             }
         }
@@ -371,8 +391,8 @@ namespace VBThread
             if (!Information.IsNothing(this.t))
             {
                 // Interrupt only takes effect when the worker blocks in Sleep, Wait or Join. The
-                // worker then receives ThreadInterruptedException at its next Sleep, so the state
-                // read below may still show the worker as running or sleeping.
+                // worker then receives ThreadInterruptedException at its next Sleep or Invoke, so the
+                // state read below may still show the worker as running or sleeping.
                 this.t.Interrupt();
 				this.Label2.Text = "ThreadState : " + this.t.ThreadState.ToString();
 				this.Button1.Enabled = true;
@@ -384,7 +404,8 @@ namespace VBThread
 
         private void Button4_Click(object sender, EventArgs e)
         {
-            if (!Information.IsNothing(this.t))
+            // A worker that has finished can no longer be suspended.
+            if (!Information.IsNothing(this.t) && this.t.IsAlive)
             {
                 // A suspended worker stays suspended until Resume is called, and the label keeps
                 // its last text meanwhile.
@@ -397,6 +418,11 @@ namespace VBThread
         {
             if (!Information.IsNothing(this.t))
             {
+                // Abort refuses a suspended worker, so it is resumed first.
+                if ((this.t.ThreadState & System.Threading.ThreadState.Suspended) != 0)
+                {
+                    this.t.Resume();
+                }
                 // Abort only requests termination by raising ThreadAbortException in the worker,
                 // so the state read next may be AbortRequested rather than Stopped.
                 this.t.Abort();

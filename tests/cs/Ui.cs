@@ -47,14 +47,14 @@ public static class Ui
     }
 
     /// <summary>
-    /// Lets the form handle its messages until the condition holds, for ten seconds at most.
+    /// Lets the form handle its messages until the condition holds, for ten seconds at most by default.
     /// </summary>
-    public static void WaitFor(Func<bool> condition)
+    public static void WaitFor(Func<bool> condition, int seconds = 10)
     {
         Stopwatch watch = Stopwatch.StartNew();
         while (!condition())
         {
-            Assert.True(watch.ElapsedMilliseconds < 10000, "timed out");
+            Assert.True(watch.ElapsedMilliseconds < seconds * 1000, "timed out");
             Application.DoEvents();
             Thread.Sleep(20);
         }

@@ -1,5 +1,4 @@
 using System;
-using System.IO;
 using System.Reflection;
 using System.Threading;
 using System.Windows.Forms;
@@ -7,6 +6,12 @@ using Xunit;
 
 public class VBThreadTests
 {
+    public VBThreadTests()
+    {
+        // Controls may then be touched only from the thread that made them, as under a debugger.
+        Control.CheckForIllegalCrossThreadCalls = true;
+    }
+
     private static int Count(Form form)
     {
         string text = form.Controls["Label1"].Text;
@@ -79,9 +84,29 @@ public class VBThreadTests
     public void InterruptEndsTheWorkerAtItsNextSleep()
     {
         AssertEndsTheWorker("Button3");
-        // The unhandled ThreadInterruptedException ends the worker alone only under this policy.
-        string config = File.ReadAllText(Path.Combine(AppDomain.CurrentDomain.BaseDirectory, "VBThread.exe.config"));
-        Assert.Contains("<legacyUnhandledExceptionPolicy enabled=\"1\"", config);
+        // The worker's method ends without an error, which would otherwise end the program.
+        using (Form form = new VBThread.Form1())
+        {
+            form.Show();
+            Exception error = null;
+            Thread worker = new Thread(() =>
+            {
+                try
+                {
+                    typeof(VBThread.Form1).GetMethod("ThreadMethod", BindingFlags.NonPublic | BindingFlags.Instance).Invoke(form, null);
+                }
+                catch (TargetInvocationException e)
+                {
+                    error = e.InnerException;
+                }
+            });
+            typeof(VBThread.Form1).GetField("t", BindingFlags.NonPublic | BindingFlags.Instance).SetValue(form, worker);
+            worker.Start();
+            Ui.WaitFor(() => Count(form) > 0);
+            Ui.Click(form, "Button3");
+            Ui.WaitFor(() => !worker.IsAlive);
+            Assert.Null(error);
+        }
     }
 
     [Fact]
@@ -98,6 +123,19 @@ public class VBThreadTests
             Assert.Equal(count, Count(form));
             Ui.Click(form, "Button6");
             Ui.Click(form, "Button5");
+        }
+    }
+
+    [Fact]
+    public void AFullRunEndsAndSuspendThenDoesNothing()
+    {
+        using (Form form = Started())
+        {
+            Ui.WaitFor(() => form.Controls["Button1"].Enabled, 60);
+            Assert.Equal("Exiting Thread", form.Controls["Label1"].Text);
+            Assert.True(Worker(form).Join(5000));
+            Assert.Empty(Ui.Click(form, "Button4"));
+            Assert.Equal("Label2", form.Controls["Label2"].Text);
         }
     }
 
