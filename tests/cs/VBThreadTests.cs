@@ -18,9 +18,11 @@ public class VBThreadTests
         return text.StartsWith("Thread itération ") ? int.Parse(text.Substring(17)) : -1;
     }
 
+    private static readonly FieldInfo WorkerField = typeof(VBThread.Form1).GetField("t", BindingFlags.NonPublic | BindingFlags.Instance);
+
     private static Thread Worker(Form form)
     {
-        return (Thread)typeof(VBThread.Form1).GetField("t", BindingFlags.NonPublic | BindingFlags.Instance).GetValue(form);
+        return (Thread)WorkerField.GetValue(form);
     }
 
     private static Form Started()
@@ -100,7 +102,7 @@ public class VBThreadTests
                     error = e.InnerException;
                 }
             });
-            typeof(VBThread.Form1).GetField("t", BindingFlags.NonPublic | BindingFlags.Instance).SetValue(form, worker);
+            WorkerField.SetValue(form, worker);
             worker.Start();
             Ui.WaitFor(() => Count(form) > 0);
             Ui.Click(form, "Button3");
