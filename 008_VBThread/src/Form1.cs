@@ -65,15 +65,15 @@ namespace VBThread
             [MethodImpl(MethodImplOptions.Synchronized)]
             set
             {
-                EventHandler value2 = new EventHandler(this.Button1_Click);
+                EventHandler handler = new EventHandler(this.Button1_Click);
                 if (this._Button1 != null)
                 {
-                    this._Button1.Click -= value2;
+                    this._Button1.Click -= handler;
                 }
                 this._Button1 = value;
                 if (this._Button1 != null)
                 {
-                    this._Button1.Click += value2;
+                    this._Button1.Click += handler;
                 }
             }
         }
@@ -87,13 +87,7 @@ namespace VBThread
             [MethodImpl(MethodImplOptions.Synchronized)]
             set
             {
-                if (this._Label1 != null)
-                {
-                }
                 this._Label1 = value;
-                if (this._Label1 != null)
-                {
-                }
             }
         }
 
@@ -106,15 +100,15 @@ namespace VBThread
             [MethodImpl(MethodImplOptions.Synchronized)]
             set
             {
-                EventHandler value2 = new EventHandler(this.Button2_Click);
+                EventHandler handler = new EventHandler(this.Button2_Click);
                 if (this._Button2 != null)
                 {
-                    this._Button2.Click -= value2;
+                    this._Button2.Click -= handler;
                 }
                 this._Button2 = value;
                 if (this._Button2 != null)
                 {
-                    this._Button2.Click += value2;
+                    this._Button2.Click += handler;
                 }
             }
         }
@@ -128,15 +122,15 @@ namespace VBThread
             [MethodImpl(MethodImplOptions.Synchronized)]
             set
             {
-                EventHandler value2 = new EventHandler(this.Button3_Click);
+                EventHandler handler = new EventHandler(this.Button3_Click);
                 if (this._Button3 != null)
                 {
-                    this._Button3.Click -= value2;
+                    this._Button3.Click -= handler;
                 }
                 this._Button3 = value;
                 if (this._Button3 != null)
                 {
-                    this._Button3.Click += value2;
+                    this._Button3.Click += handler;
                 }
             }
         }
@@ -150,13 +144,7 @@ namespace VBThread
             [MethodImpl(MethodImplOptions.Synchronized)]
             set
             {
-                if (this._Label2 != null)
-                {
-                }
                 this._Label2 = value;
-                if (this._Label2 != null)
-                {
-                }
             }
         }
 
@@ -172,15 +160,15 @@ namespace VBThread
                 // Delegates built from the same target and method compare equal, so this -=
                 // detaches the handler attached to the previous button before the new one is
                 // stored.
-                EventHandler value2 = new EventHandler(this.Button4_Click);
+                EventHandler handler = new EventHandler(this.Button4_Click);
                 if (this._Button4 != null)
                 {
-                    this._Button4.Click -= value2;
+                    this._Button4.Click -= handler;
                 }
                 this._Button4 = value;
                 if (this._Button4 != null)
                 {
-                    this._Button4.Click += value2;
+                    this._Button4.Click += handler;
                 }
             }
         }
@@ -194,15 +182,15 @@ namespace VBThread
             [MethodImpl(MethodImplOptions.Synchronized)]
             set
             {
-                EventHandler value2 = new EventHandler(this.Button5_Click);
+                EventHandler handler = new EventHandler(this.Button5_Click);
                 if (this._Button5 != null)
                 {
-                    this._Button5.Click -= value2;
+                    this._Button5.Click -= handler;
                 }
                 this._Button5 = value;
                 if (this._Button5 != null)
                 {
-                    this._Button5.Click += value2;
+                    this._Button5.Click += handler;
                 }
             }
         }
@@ -216,15 +204,15 @@ namespace VBThread
             [MethodImpl(MethodImplOptions.Synchronized)]
             set
             {
-                EventHandler value2 = new EventHandler(this.Button6_Click);
+                EventHandler handler = new EventHandler(this.Button6_Click);
                 if (this._Button6 != null)
                 {
-                    this._Button6.Click -= value2;
+                    this._Button6.Click -= handler;
                 }
                 this._Button6 = value;
                 if (this._Button6 != null)
                 {
-                    this._Button6.Click += value2;
+                    this._Button6.Click += handler;
                 }
             }
         }
@@ -307,9 +295,9 @@ namespace VBThread
 
         private void ThreadMethod()
         {
-            // The loop runs for num = 0 through 500 inclusive, which is 501 iterations. At 50 ms
+            // The loop runs for iteration = 0 through 500 inclusive, which is 501 iterations. At 50 ms
             // of sleep each, a full run takes at least about 25 seconds.
-            long num = 0L;
+            long iteration = 0L;
             try
             {
                 do
@@ -317,7 +305,7 @@ namespace VBThread
                     // The labels belong to the window's thread, so the worker has it set them.
                     this.Invoke(new MethodInvoker(delegate
                     {
-                        this.Label1.Text = "Thread itération " + num.ToString();
+                        this.Label1.Text = "Thread itération " + iteration.ToString();
                         // Refresh repaints the label immediately rather than waiting for a later paint
                         // message, so each count is shown as it is set.
                         this.Label1.Refresh();
@@ -327,10 +315,9 @@ namespace VBThread
                     Thread.Sleep(50);
                     // The checked addition would throw OverflowException on overflow, which the bound
                     // of 500 keeps from happening.
-                    long num2 = checked(num + 1L);
-                    num = num2;
+                    iteration = checked(iteration + 1L);
                 }
-                while (num <= 500L);
+                while (iteration <= 500L);
             }
             catch (ThreadInterruptedException)
             {
