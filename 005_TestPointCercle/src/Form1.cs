@@ -36,13 +36,7 @@ namespace TestPointCercle
 			[MethodImpl(MethodImplOptions.Synchronized)]
 			set
 			{
-				if (_TextBox1 != null)
-				{
-				}
 				_TextBox1 = value;
-				if (_TextBox1 != null)
-				{
-				}
 			}
 		}
 		private System.Windows.Forms.TextBox _TextBox1;
@@ -156,7 +150,7 @@ namespace TestPointCercle
             catch (Exception exc)
             {
                 Interaction.MsgBox(exc.Message);
-            };
+            }
 		}
 	}
 }
