@@ -48,8 +48,7 @@ namespace Cercle
         }
         public override string GetInfo()
         {
-            String s = "CCercle.GetInfo";
-            return s;
+            return "CCercle.GetInfo";
         }
     }
 }

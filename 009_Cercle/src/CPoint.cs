@@ -35,8 +35,7 @@ namespace Point
         }
         public virtual string GetInfo()
         {
-            String s = "CPoint.GetInfo";
-            return s;
+            return "CPoint.GetInfo";
         }
     }
 }
