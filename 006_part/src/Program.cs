@@ -10,9 +10,9 @@ public class HelloWorld : Object
     /// <summary>
     /// Converts plain .NET strings to java.lang.String before calling main.
     /// </summary>
-    public static void EntryFromArgs(string[] b)
+    public static void EntryFromArgs(string[] args)
     {
-        main(String.fromConstantPoolString(b));
+        main(String.fromConstantPoolString(args));
     }
 
     public HelloWorld()
